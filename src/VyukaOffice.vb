@@ -293,6 +293,38 @@ Public Class TVyuka
         Return True
     End Function
 End Class
+Public Class TVyukaOffice
+    Inherits TVyuka
+    Public Sub New(ByVal _id_modul As Integer, ByVal _typ_modul As Integer, ByVal _id_help As Integer, ByVal _lekce As TLekce)
+        MyBase.New(_id_modul, _typ_modul, _id_help, _lekce)
+    End Sub
+    ' The module does the current task by itself, and the lesson moves on to the next one.
+    Public Sub proved_ukol()
+        If ukol > lekce.Pocet_Ukolu Then Exit Sub
+        lekce_dll.ProvedUkol(lekce.Poradi, ukol)
+        ukol = ukol + 1
+        update_log_lekce()
+    End Sub
+    ' An empty answer of the module means the task is done; any other text tells what is wrong.
+    Public Sub zkontroluj_ukol()
+        If ukol > lekce.Pocet_Ukolu Then Exit Sub
+        Dim vysledek As String = lekce_dll.ZkontrolujUkol(lekce.Poradi, ukol)
+        If vysledek = "" Then
+            ukol = ukol + 1
+            update_log_lekce()
+        Else
+            ZobrazChybu(vysledek)
+        End If
+    End Sub
+    Public Overridable Sub ZobrazChybu(ByVal vysledek As String)
+        Try
+            Dim fChyba As New FChyba
+            fChyba.ShowDialog(klient.get_error(lekce.ID, ukol, lekce_dll) & vysledek, False)
+            fChyba.Dispose()
+        Catch : Throw New MyException
+        End Try
+    End Sub
+End Class
 Public Class TVyukaIbm
     Inherits TVyukaOffice
     Public Sub New(ByVal _id_modul As Integer, ByVal _typ_modul As Integer, ByVal _id_help As Integer, ByVal _lekce As TLekce)
@@ -307,9 +339,9 @@ Public Class TVyukaIbm
         ' If an image file is missing, that panel keeps its current background and the remaining
         ' lines still run.
         On Error Resume Next
-        vyuka_form.PanelLeft.BackgroundImage = Image.FromFile(AppPath & "\services\left_tool.jpg")
-        vyuka_form.PanelCenter.BackgroundImage = Image.FromFile(AppPath & "\services\center_tool.jpg")
-        vyuka_form.PanelRight.BackgroundImage = Image.FromFile(AppPath & "\services\right_tool.jpg")
+        vyuka_form.PanelLeft.BackgroundImage = Image.FromFile(AppPath & "/services/left_tool.jpg")
+        vyuka_form.PanelCenter.BackgroundImage = Image.FromFile(AppPath & "/services/center_tool.jpg")
+        vyuka_form.PanelRight.BackgroundImage = Image.FromFile(AppPath & "/services/right_tool.jpg")
     End Sub
     Public Overrides Sub BSupport_MouseEnter()
         vyuka_form.BSupport.ImageIndex = vyuka_form.BSupport.Tag + 1

@@ -63,7 +63,7 @@ Public Class FChyba
 
         ' A missing image file skips only its own statement, so Load still finishes.
         On Error Resume Next
-        Caption.BackgroundImage = Image.FromFile(AppPath & "\services\chyba_text.gif")
+        Caption.BackgroundImage = Image.FromFile(AppPath & "/services/chyba_text.gif")
 
 
         If IBM Then
@@ -71,12 +71,12 @@ Public Class FChyba
             ' Images added to the list are scaled to ImageSize, so the size must match the widened
             ' 130-pixel button before the Add calls.
             ilSupport.ImageSize = New Size(130, 30)
-            ilSupport.Images.Add(Image.FromFile(AppPath & "\services\tl_pomoc_cervene_ibm.gif"))
-            ilSupport.Images.Add(Image.FromFile(AppPath & "\services\tl_pomoc_cervene_over_ibm.gif"))
+            ilSupport.Images.Add(Image.FromFile(AppPath & "/services/tl_pomoc_cervene_ibm.gif"))
+            ilSupport.Images.Add(Image.FromFile(AppPath & "/services/tl_pomoc_cervene_over_ibm.gif"))
         Else
 
-            ilSupport.Images.Add(Image.FromFile(AppPath & "\services\tl_pomoc_cervene.gif"))
-            ilSupport.Images.Add(Image.FromFile(AppPath & "\services\tl_pomoc_cervene_over.gif"))
+            ilSupport.Images.Add(Image.FromFile(AppPath & "/services/tl_pomoc_cervene.gif"))
+            ilSupport.Images.Add(Image.FromFile(AppPath & "/services/tl_pomoc_cervene_over.gif"))
 
 
         End If
