@@ -57,6 +57,7 @@ Public Class FChyba
 
     Private Sub FChyba_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If Not chybaPos.IsEmpty Then
+            Me.StartPosition = FormStartPosition.Manual
             Me.Left = chybaPos.X
             Me.Top = chybaPos.Y
         End If
