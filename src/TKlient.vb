@@ -10,10 +10,10 @@ Public Class TKlient
         Return GetAppDataPath() & "\" & GetDocFolder() & "\log_lekce.xml"
     End Function
 
-    Private Function nacti_log() As XmlDocument
+    Private Function nacti_log(ByVal soubor As String) As XmlDocument
         Dim doc As New XmlDocument
-        If IO.File.Exists(log_soubor) Then
-            doc.LoadXml(IO.File.ReadAllText(log_soubor))
+        If IO.File.Exists(soubor) Then
+            doc.LoadXml(IO.File.ReadAllText(soubor))
         Else
             doc.LoadXml("<log/>")
         End If
@@ -23,7 +23,8 @@ Public Class TKlient
     ' Adds a row and returns its id (from 1), or -1 when the log cannot be written.
     Public Function insert_log_lekce(ByVal id_lekce As Integer, ByVal stav As Integer) As Integer
         Try
-            Dim doc As XmlDocument = nacti_log()
+            Dim soubor As String = log_soubor()
+            Dim doc As XmlDocument = nacti_log(soubor)
             Dim radek As XmlElement = doc.CreateElement("lekce")
             Dim id As Integer = doc.DocumentElement.ChildNodes.Count + 1
             radek.SetAttribute("id", id)
@@ -31,7 +32,7 @@ Public Class TKlient
             radek.SetAttribute("stav", stav)
             doc.DocumentElement.AppendChild(radek)
             IO.Directory.CreateDirectory(GetAppDataPath() & "\" & GetDocFolder())
-            IO.File.WriteAllText(log_soubor, doc.OuterXml)
+            IO.File.WriteAllText(soubor, doc.OuterXml)
             Return id
         Catch
             Return -1
@@ -40,14 +41,15 @@ Public Class TKlient
 
     ' Stores the task that the lesson of row id_log has reached.
     Public Sub update_log_lekce(ByVal stav As Integer, ByVal id_log As Integer)
-        Dim doc As XmlDocument = nacti_log()
+        Dim soubor As String = log_soubor()
+        Dim doc As XmlDocument = nacti_log(soubor)
         CType(doc.SelectSingleNode("/log/lekce[@id='" & id_log & "']"), XmlElement).SetAttribute("stav", stav)
-        IO.File.WriteAllText(log_soubor, doc.OuterXml)
+        IO.File.WriteAllText(soubor, doc.OuterXml)
     End Sub
 
     ' The last stored task of the lesson, or 1 for a lesson not started yet.
     Public Function get_stav_lekce(ByVal id_lekce As Integer) As Integer
-        Dim radky As XmlNodeList = nacti_log().SelectNodes("/log/lekce[@id_lekce='" & id_lekce & "']")
+        Dim radky As XmlNodeList = nacti_log(log_soubor()).SelectNodes("/log/lekce[@id_lekce='" & id_lekce & "']")
         If radky.Count = 0 Then Return 1
         Return radky(radky.Count - 1).Attributes("stav").Value
     End Function
