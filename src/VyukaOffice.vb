@@ -110,26 +110,29 @@ Public Class TVyuka
         Application.DoEvents()
 
         Dim ukol As Integer
-        For ukol = 1 To max_ukol - 1
-            lekce_dll.ProvedUkol(lekce.Poradi, ukol)
-            fProgress.position = ukol
+        Try
+            For ukol = 1 To max_ukol - 1
+                lekce_dll.ProvedUkol(lekce.Poradi, ukol)
+                fProgress.position = ukol
 
-            Application.DoEvents()
+                Application.DoEvents()
 
-            ' Collects and waits for finalizers after each task, so objects released by the
-            ' previous task are finalized before the next one runs.
-            System.GC.Collect()
-            System.GC.WaitForPendingFinalizers()
+                ' Collects and waits for finalizers after each task, so objects released by the
+                ' previous task are finalized before the next one runs.
+                System.GC.Collect()
+                System.GC.WaitForPendingFinalizers()
 
-            Application.DoEvents()
+                Application.DoEvents()
 
-        Next
+            Next
 
-        ' Shows the last reached task again after the replay.
-        Me.ukol = max_ukol
+            ' Shows the last reached task again after the replay.
+            Me.ukol = max_ukol
 
-        fProgress.Close()
-        fProgress.Dispose()
+        Finally
+            fProgress.Close()
+            fProgress.Dispose()
+        End Try
     End Sub
     Protected Sub znovu_proved_ukoly(ByVal dotaz As Boolean, Optional ByVal TestOpened As Boolean = True)
         If dotaz AndAlso FResetLekce.ShowDialog() <> Windows.Forms.DialogResult.Yes Then Exit Sub

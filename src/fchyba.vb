@@ -103,6 +103,7 @@ Public Class FChyba
         ' DrawRectangle covers width + 1 pixels, hence the - 1. On the title bar only the top and
         ' sides fall inside the panel.
         e.Graphics.DrawRectangle(pen, 0, 0, Me.Width - 1, Me.Height - 1)
+        pen.Dispose()
 
     End Sub
 

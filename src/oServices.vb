@@ -183,6 +183,9 @@ Module oServices
                 ' The image folder goes right after the first quote following "src": with C:\img,
                 ' src="a.png" becomes src="C:\img\a.png". The next search starts from that quote.
                 html = Mid(html, 1, pos) & _img_path & "\" & Mid(html, pos + 1)
+            Else
+                ' No quote follows, so no later "src" has one either.
+                Exit While
             End If
         End While
         Return nastav_styl(html, _style_path)
@@ -253,7 +256,7 @@ Module oServices
             ' Code page 1250 is the Central European Windows code page. Characters outside it are
             ' replaced before sending.
             utfKodovani = System.Text.Encoding.GetEncoding(1250)
-            data = utfKodovani.GetBytes("odesilatel=" & odesilatel & "&adresa=" & adresa & "&predmet=" & predmet & "&text=" & text)
+            data = utfKodovani.GetBytes("odesilatel=" & HttpUtility.UrlEncode(odesilatel, utfKodovani) & "&adresa=" & HttpUtility.UrlEncode(adresa, utfKodovani) & "&predmet=" & HttpUtility.UrlEncode(predmet, utfKodovani) & "&text=" & HttpUtility.UrlEncode(text, utfKodovani))
             ' The reply is ignored and any failure is swallowed, so the caller never learns
             ' whether the mail was sent.
             odpoved = klient.UploadData("http://info.example/mail.php", "POST", data)

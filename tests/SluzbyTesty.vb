@@ -49,6 +49,9 @@ Public Class SluzbyTesty
     <Fact>
     Public Sub Textove_pomucky()
         Assert.Equal("<img src=""C:\img\a.png""><link rel=""stylesheet"" href=""C:\css\s.css"">", nastav_cesty("<img src=""a.png""><link rel=""stylesheet"" href=""s.css"">", "C:\img", "C:\css"))
+        Dim prevod = Threading.Tasks.Task.Run(Function() nastav_cesty("<img src='a.png'>", "C:\img", "C:\css"))
+        Assert.True(prevod.Wait(5000))
+        Assert.Equal("<img src='a.png'>", prevod.Result)
         Dim vysledek As String = Nothing
         Assert.True(MyFind("a[b]c", "[", "]", vysledek))
         Assert.Equal("b", vysledek)
@@ -95,13 +98,14 @@ Public Class SluzbyTesty
         Dim proxy As IWebProxy = WebRequest.DefaultWebProxy
         WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:" & CType(server.LocalEndpoint, IPEndPoint).Port)
         Try
-            send_mail("já", "b@c", "předmět", "ahoj")
+            send_mail("já", "b@c", "a&b=c+d předmět", "ahoj")
         Finally
             WebRequest.DefaultWebProxy = proxy
         End Try
         Assert.True(prijem.Wait(10000))
         server.Stop()
         Assert.StartsWith("POST http://info.example/mail.php", prijato)
-        Assert.EndsWith("odesilatel=já&adresa=b@c&predmet=předmět&text=ahoj", prijato)
+        Dim pole = Web.HttpUtility.ParseQueryString(prijato.Substring(prijato.IndexOf(vbCrLf & vbCrLf) + 4), Text.Encoding.GetEncoding(1250))
+        Assert.Equal("já|b@c|a&b=c+d předmět|ahoj", String.Join("|", pole("odesilatel"), pole("adresa"), pole("predmet"), pole("text")))
     End Sub
 End Class
