@@ -1,5 +1,5 @@
 Public Class TVyuka
-    Protected xid_modul As Integer
+    Protected id_modul As Integer
     Protected id_help As Integer
     Protected typ_modul As Integer
     Public lekce As TLekce
@@ -10,7 +10,7 @@ Public Class TVyuka
     Public id_log As Integer = -1
 
     Public Sub New(ByVal _id_modul As Integer, ByVal _typ_modul As Integer, ByVal _id_help As Integer, ByVal _lekce As TLekce)
-        xid_modul = _id_modul
+        id_modul = _id_modul
         typ_modul = _typ_modul
         id_help = _id_help
         lekce = _lekce
