@@ -252,11 +252,11 @@ Module oServices
             Dim odpoved() As Byte
             Dim klient As New System.Net.WebClient
             klient.Headers.Add("Content-Type", "application/x-www-form-urlencoded")
-            Dim utfKodovani As System.Text.Encoding
+            Dim kodovani1250 As System.Text.Encoding
             ' Code page 1250 is the Central European Windows code page. Characters outside it are
             ' replaced before sending.
-            utfKodovani = System.Text.Encoding.GetEncoding(1250)
-            data = utfKodovani.GetBytes("odesilatel=" & HttpUtility.UrlEncode(odesilatel, utfKodovani) & "&adresa=" & HttpUtility.UrlEncode(adresa, utfKodovani) & "&predmet=" & HttpUtility.UrlEncode(predmet, utfKodovani) & "&text=" & HttpUtility.UrlEncode(text, utfKodovani))
+            kodovani1250 = System.Text.Encoding.GetEncoding(1250)
+            data = kodovani1250.GetBytes("odesilatel=" & HttpUtility.UrlEncode(odesilatel, kodovani1250) & "&adresa=" & HttpUtility.UrlEncode(adresa, kodovani1250) & "&predmet=" & HttpUtility.UrlEncode(predmet, kodovani1250) & "&text=" & HttpUtility.UrlEncode(text, kodovani1250))
             ' The reply is ignored and any failure is swallowed, so the caller never learns
             ' whether the mail was sent.
             odpoved = klient.UploadData("http://info.example/mail.php", "POST", data)
